@@ -18,8 +18,6 @@ Friend Class Driver
     Private ReadOnly m_answered As New HashSet(Of Form)
 
     Public Sub New(Optional load As Boolean = True)
-        ' The file dialogs open here; in a folder of images they make thumbnails and can hang when answered.
-        Environment.CurrentDirectory = Temp
         AddHandler m_timer.Tick, AddressOf Answer
         m_timer.Start()
         If load Then
@@ -65,6 +63,13 @@ Friend Class Driver
     ''' <summary>The answer to a file dialog: the path typed as the file name, then Open or Save.</summary>
     Public Shared Function FileName(path As String) As Action(Of Form)
         Return Sub(f)
+                   ' Mono's dialog makes thumbnails of the images in its folder on a thread that waits
+                   ' for this one; closing it before they are made hangs.
+                   Dim until = Date.Now.AddSeconds(1)
+                   While Date.Now < until
+                       Application.DoEvents()
+                       Threading.Thread.Sleep(20)
+                   End While
                    f.Controls.OfType(Of ComboBox).Single(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
                    f.Controls.OfType(Of Button).Single(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
                End Sub

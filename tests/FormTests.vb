@@ -40,7 +40,7 @@ Public Class StartAndCameraTests
             d.Answers.Enqueue(Driver.FileName(ini))
             d.Invoke("fnSetIniFile")
             Assert.Equal(ini, chooser.strIniFilePath)
-            Assert.True(d.Form.m_flgVideoOpened)
+            Assert.True(d.Form.m_flgVideoOpened AndAlso Not d.Form.IsDisposed)
             Assert.Equal(2, d.Ctl(Of ComboBox)("ComboBoxTrigger").SelectedIndex)
             Assert.Equal(1500D, d.Ctl(Of NumericUpDown)("NumericUpDownExposure").Value)
             Assert.True(d.Ctl(Of Button)("ButtonGrabOne").Enabled)
