@@ -140,7 +140,7 @@ Namespace FVIL.File
                 Case ".tif", ".tiff" : format = ImageFormat.Tiff
                 Case Else : Throw New CFviException(CFviException.UnsupportedFormat, "SaveImageFile")
             End Select
-            If image Is Nothing OrElse image.HorzSize = 0 OrElse image.VertSize = 0 OrElse image.ImageType <> f_imgtype.F_IMG_UC8 Then
+            If Not Forms.CFviImageView.Drawable(image) Then
                 Throw New CFviException(CFviException.UnsupportedImage, "SaveImageFile")
             End If
             Try
@@ -198,19 +198,18 @@ Namespace FVIL.Forms
 
         ''' <summary>Sets the magnification at which the whole image fits the view.</summary>
         Public Sub FitImageSize()
-            If m_image Is Nothing OrElse m_image.HorzSize = 0 OrElse m_image.VertSize = 0 Then Return
+            If Not Drawable(m_image) Then Return
             Display.Magnification = Math.Min(ClientSize.Width / m_image.HorzSize, ClientSize.Height / m_image.VertSize)
         End Sub
 
         Public Overrides Sub Refresh()
-            Dim empty = m_image Is Nothing OrElse m_image.HorzSize = 0
-            AutoScrollMinSize = If(empty, Size.Empty, New Size(CInt(m_image.HorzSize * Display.Magnification), CInt(m_image.VertSize * Display.Magnification)))
+            AutoScrollMinSize = If(Not Drawable(m_image), Size.Empty, New Size(CInt(m_image.HorzSize * Display.Magnification), CInt(m_image.VertSize * Display.Magnification)))
             MyBase.Refresh()
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
-            If m_image Is Nothing OrElse m_image.HorzSize = 0 OrElse m_image.VertSize = 0 OrElse m_image.ImageType <> f_imgtype.F_IMG_UC8 Then Return
+            If Not Drawable(m_image) Then Return
             Dim mag = CSng(Display.Magnification), w = m_image.HorzSize, h = m_image.VertSize
             e.Graphics.TranslateTransform(AutoScrollPosition.X, AutoScrollPosition.Y)
             e.Graphics.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
@@ -227,6 +226,11 @@ Namespace FVIL.Forms
                 If w > 1 Then e.Graphics.DrawLines(Pens.Lime, profile)
             End If
         End Sub
+
+        ''' <summary>Whether there is a non-empty 8-bit image to draw or write.</summary>
+        Friend Shared Function Drawable(image As Data.CFviImage) As Boolean
+            Return image IsNot Nothing AndAlso image.HorzSize > 0 AndAlso image.VertSize > 0 AndAlso image.ImageType = f_imgtype.F_IMG_UC8
+        End Function
 
         ''' <summary>The image's first channel as a 24-bit grey bitmap.</summary>
         Friend Shared Function ToBitmap(image As Data.CFviImage) As Bitmap
