@@ -159,7 +159,7 @@ Public Class Form_Calibration_SAMPLE
             Catch ex As CFviException
                 Windows.Forms.MessageBox.Show(String.Format("ErrorCode={0}", ex.ErrorCode), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Catch ex As Exception
-                Windows.Forms.MessageBox.Show(String.Format("ErrorCode={0}", m_video.ErrorCode), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Windows.Forms.MessageBox.Show(If(m_video Is Nothing, ex.Message, String.Format("ErrorCode={0}", m_video.ErrorCode)), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         Else
             If Form_BROWSEINI.UseFileFlg Then
@@ -217,7 +217,7 @@ Public Class Form_Calibration_SAMPLE
         Catch ex As CFviException
             Windows.Forms.MessageBox.Show(String.Format("ErrorCode={0}", ex.ErrorCode), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
-            Windows.Forms.MessageBox.Show(String.Format("ErrorCode={0}", m_video.ErrorCode), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Windows.Forms.MessageBox.Show(If(m_video Is Nothing, ex.Message, String.Format("ErrorCode={0}", m_video.ErrorCode)), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -308,15 +308,15 @@ Public Class Form_Calibration_SAMPLE
             ' progress. With 5 sheets, the fifth successful add computes the parameters.
             If NumericUpDownTimes.Value = m_MumberOfAheets Then
                 ' Get camera parameter
-                api.fnFIE_calib_calc_intrinsic_parameters(h_calib, m_Camera)
+                rtn = api.fnFIE_calib_calc_intrinsic_parameters(h_calib, m_Camera)
                 ' Resetting both values makes the next registration open a fresh object and start
                 ' counting again from 0.
                 m_MumberOfAheets = 0
                 m_CalibObjFlg = False
 
-                ButtonExecute.Enabled = True
+                ButtonExecute.Enabled = (rtn = 0)
                 ' Display message
-                MessageBox.Show("補正する画像を表示し、歪み補正実行ボタンを押してください。", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                If rtn = 0 Then MessageBox.Show("補正する画像を表示し、歪み補正実行ボタンを押してください。", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 NumericUpDownTimes.Enabled = True
                 ComboBoxModelType.Enabled = True
                 NumericUpDownNumber.Enabled = True
@@ -361,7 +361,7 @@ Public Class Form_Calibration_SAMPLE
         Catch ex As CFviException
             Windows.Forms.MessageBox.Show(String.Format("ErrorCode={0}", ex.ErrorCode), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
-            Windows.Forms.MessageBox.Show(String.Format("ErrorCode={0}", m_video.ErrorCode), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Windows.Forms.MessageBox.Show(If(m_video Is Nothing, ex.Message, String.Format("ErrorCode={0}", m_video.ErrorCode)), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -409,7 +409,8 @@ Public Class Form_Calibration_SAMPLE
         Try
             ' パラメータ設定
             NumericUpDownTimes.Value = 5
-            m_MumberOfAheets = 5
+            m_MumberOfAheets = 0
+            m_CalibObjFlg = False
 
             NumericUpDownNumber.Value = 7
 
@@ -475,7 +476,7 @@ Public Class Form_Calibration_SAMPLE
         Catch ex As CFviException
             Windows.Forms.MessageBox.Show(String.Format("ErrorCode={0}", ex.ErrorCode), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
-            Windows.Forms.MessageBox.Show(String.Format("ErrorCode={0}", m_video.ErrorCode), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Windows.Forms.MessageBox.Show(If(m_video Is Nothing, ex.Message, String.Format("ErrorCode={0}", m_video.ErrorCode)), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

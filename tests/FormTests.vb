@@ -87,6 +87,14 @@ Public Class StartAndCameraTests
             Assert.Equal("Error: ErrorCode=8", d.Seen.Last())
             Assert.Equal(8, d.Form.m_video.ErrorCode)
         End Using
+        ' a camera that failed to open leaves Grab One enabled; pressing it gives an error, not a crash
+        Using d As New Driver
+            d.ChooseCamera("FvbtGigeV", "missing.bmp")
+            d.Click("ButtonGrabOne_Click")
+            Application.DoEvents()
+            Assert.Equal(3, d.Seen.Count)
+            Assert.StartsWith("Error: ", d.Seen.Last())
+        End Using
     End Sub
 
     <Fact>
@@ -240,6 +248,22 @@ Public Class CalibrationTests
             Assert.InRange(d.Form.m_Camera.fx, 690, 710)
             Assert.InRange(d.Form.m_Camera.fy, 690, 710)
             Assert.InRange(d.Form.m_Camera.k1, -0.46, -0.44)
+
+            ' a set of face-on sheets gives no camera: the error, and no correction
+            d.Ctl(Of NumericUpDown)("NumericUpDownTimes").Value = 1
+            Dim faceOn = IO.Path.Combine(Driver.Temp, "face-on.bmp")
+            Using bmp As New Bitmap(640, 480), g = Graphics.FromImage(bmp)
+                g.Clear(Color.LightGray)
+                For k = 0 To 48
+                    g.FillEllipse(Brushes.Black, 156 + 50 * (k Mod 7), 76 + 50 * (k \ 7), 28, 28)
+                Next
+                bmp.Save(faceOn)
+            End Using
+            FVIL.File.Function.LoadImageFile(faceOn, d.Form.m_image, FVIL.PixelMode.Gray8)
+            d.Click("ButtonRegistration_Click")
+            Application.DoEvents()
+            Assert.Equal("Error: F_ERR_CALIB_SHEETS_NOT_TILTED", d.Seen.Last())
+            Assert.False(d.Ctl(Of Button)("ButtonExecute").Enabled)
         End Using
     End Sub
 
@@ -270,6 +294,9 @@ Public Class CalibrationTests
     <Fact>
     Public Sub AutoExecuteRegistersTheFiveImagesAndCorrectsImage0()
         Using d As New Driver
+            ' a manual set still in progress gives way to the run's own set
+            FVIL.File.Function.LoadImageFile(IO.Path.Combine(Driver.Here, "image3.bmp"), d.Form.m_image, FVIL.PixelMode.Gray8)
+            d.Click("ButtonRegistration_Click")
             d.Click("ButtonAutoExecute_Click")
             Application.DoEvents()
             Assert.Equal("Information: 歪み補正を実行します。", d.Seen.Last())
