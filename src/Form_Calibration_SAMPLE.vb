@@ -26,7 +26,7 @@ Public Class Form_Calibration_SAMPLE
     ''' The number of sheets added to the current calibration object. It is reset when the object
     ''' opens and after the parameters are computed.
     ''' </summary>
-    Public m_MumberOfAheets As Integer = 0
+    Public m_NumberOfSheets As Integer = 0
     Public m_CalibObjFlg As Boolean = False
     Public m_Length As Double = 6.5
     'キャリプレーションオフセット
@@ -291,7 +291,7 @@ Public Class Form_Calibration_SAMPLE
             If rtn <> 0 Then
                 Return rtn
             Else
-                m_MumberOfAheets = 0
+                m_NumberOfSheets = 0
                 m_CalibObjFlg = True
             End If
         End If
@@ -302,16 +302,16 @@ Public Class Form_Calibration_SAMPLE
         If rtn <> 0 Then
             Return rtn
         Else
-            m_MumberOfAheets = m_MumberOfAheets + 1
+            m_NumberOfSheets = m_NumberOfSheets + 1
 
             ' Equality is safe here because NumericUpDownTimes is disabled while a set is in
             ' progress. With 5 sheets, the fifth successful add computes the parameters.
-            If NumericUpDownTimes.Value = m_MumberOfAheets Then
+            If NumericUpDownTimes.Value = m_NumberOfSheets Then
                 ' Get camera parameter
                 rtn = api.fnFIE_calib_calc_intrinsic_parameters(h_calib, m_Camera)
                 ' Resetting both values makes the next registration open a fresh object and start
                 ' counting again from 0.
-                m_MumberOfAheets = 0
+                m_NumberOfSheets = 0
                 m_CalibObjFlg = False
 
                 ButtonExecute.Enabled = (rtn = 0)
@@ -409,7 +409,7 @@ Public Class Form_Calibration_SAMPLE
         Try
             ' パラメータ設定
             NumericUpDownTimes.Value = 5
-            m_MumberOfAheets = 0
+            m_NumberOfSheets = 0
             m_CalibObjFlg = False
 
             NumericUpDownNumber.Value = 7

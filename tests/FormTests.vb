@@ -234,7 +234,7 @@ Public Class CalibrationTests
             d.Click("ButtonRegistration_Click")
             Application.DoEvents()
             If sheet = 2 Then Assert.Equal("Error: F_ERR_CALIB_CIRCLE_GRID_NOT_FOUND", d.Seen.Last())
-            Assert.Equal(If(sheet = 6, 0, Math.Max(1, sheet - 1)), d.Form.m_MumberOfAheets)
+            Assert.Equal(If(sheet = 6, 0, Math.Max(1, sheet - 1)), d.Form.m_NumberOfSheets)
         Next
         Return d
     End Function
