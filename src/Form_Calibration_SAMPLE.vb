@@ -13,7 +13,7 @@ Public Class Form_Calibration_SAMPLE
     Public m_dstimage As New FVIL.Data.CFviImage        '出力画像オブジェクト
     Public m_video As FVIL.Video.CFviVideo = Nothing    'カメラオブジェクト
     Public m_timer As New CFviTimeCounter             '処理時間計測用のタイマー
-    Public formBroseIni As New Form_BROWSEINI        'iniファイル設定フォーム
+    Public formBrowseIni As New Form_BROWSEINI       'iniファイル設定フォーム
     Public m_strIniFilePath As String               'iniファイルにフルパス名
     Public m_flgVideoOpened As Boolean              'カメラオープンフラグ
 
@@ -129,8 +129,6 @@ Public Class Form_Calibration_SAMPLE
     End Sub
 
     Private Sub fnSetIniFile()
-        Dim formBroseIni As New Form_BROWSEINI
-
         ' An empty path means no camera was chosen. The form then runs from files with Grab
         ' disabled, or closes if files are not in use either.
         m_strIniFilePath = ""
