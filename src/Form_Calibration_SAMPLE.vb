@@ -285,7 +285,7 @@ Public Class Form_Calibration_SAMPLE
             End If
 
             ' キャリプレーションオブジェクト生成
-            h_calib = api.fnFIE_calib_open2(CInt(f_calib_model_type.F_CALIB_MODEL_CIRCLE), CInt(NumericUpDownNumber.Value), CDbl(m_Length), m_Offset, rtn)
+            h_calib = api.fnFIE_calib_open2(CInt(f_calib_model_type.F_CALIB_MODEL_CIRCLE), CInt(NumericUpDownNumber.Value), m_Length, m_Offset, rtn)
             If rtn <> 0 Then
                 Return rtn
             Else
@@ -586,7 +586,7 @@ Public Class Form_Calibration_SAMPLE
         Try
             ' Double.Parse uses the current culture. An empty or half-typed box fails on each
             ' keystroke.
-            m_Length = Double.Parse(TextBoxLength.Text.ToString())
+            m_Length = Double.Parse(TextBoxLength.Text)
         Catch ex As Exception
             'パラメータ設定
             TextBoxLength.Text = "6.5"
@@ -596,7 +596,7 @@ Public Class Form_Calibration_SAMPLE
 
     Private Sub TextBoxOffsetX_TextChanged(sender As Object, e As EventArgs) Handles TextBoxOffsetX.TextChanged
         Try
-            m_Offset.x = Double.Parse(TextBoxOffsetX.Text.ToString())
+            m_Offset.x = Double.Parse(TextBoxOffsetX.Text)
         Catch ex As Exception
             'パラメータ設定
             TextBoxOffsetX.Text = "0.0"
@@ -606,7 +606,7 @@ Public Class Form_Calibration_SAMPLE
 
     Private Sub TextBoxOffsetY_TextChanged(sender As Object, e As EventArgs) Handles TextBoxOffsetY.TextChanged
         Try
-            m_Offset.y = Double.Parse(TextBoxOffsetY.Text.ToString())
+            m_Offset.y = Double.Parse(TextBoxOffsetY.Text)
         Catch ex As Exception
             ' Resetting the text raises TextChanged again, so m_Offset.y ends at 0.
             TextBoxOffsetY.Text = "0.0"
